@@ -1,0 +1,154 @@
+Imports System.Net
+Imports System.IO
+
+Public Class CWebPicture
+
+    ''' <summary>
+    ''' Verilen Adresteki Tüm Resimlerin Adresini Verir.
+    ''' </summary>
+    ''' <param name="uri">Adres.</param>
+    Public Shared Function ParsePictures(ByVal uri As Uri) As Hashtable
+
+        '<img src="5.Bölüm/Images/resim548.jpg" width="250" height="175"> örnek
+        Dim liste As String
+        Dim sr As StreamReader
+        Dim s As Stream
+        Dim StartIndex As Integer
+        ' Used as a set: key and value are both the address, so duplicates are skipped.
+        Dim htResim As Hashtable = New Hashtable
+        Dim kaynak_resim1, kaynak_resim2, kaynak_resim3 As String
+        Dim request As HttpWebRequest = DirectCast(WebRequest.Create(uri), HttpWebRequest)
+        request.MaximumAutomaticRedirections = 4
+        ' The header limit is in kilobytes; longer headers make GetResponse throw.
+        request.MaximumResponseHeadersLength = 4
+        ' Sends the current Windows user's credentials to servers that ask for integrated
+        ' authentication.
+        request.Credentials = CredentialCache.DefaultCredentials
+
+        ' Resim HTML ise
+        Dim response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
+
+        ' Non-HTML pages return Nothing rather than an empty table.
+        If response.ContentType.Contains("text/html") = False Then
+            Return Nothing
+        End If
+
+        s = response.GetResponseStream
+        sr = New StreamReader(s, System.Text.Encoding.GetEncoding(response.CharacterSet))
+
+        liste = sr.ReadToEnd
+
+        Do Until liste = String.Empty
+            ' Matching is case-sensitive and needs src as the first attribute after "<img".
+            StartIndex = liste.IndexOf("<img src")
+            If StartIndex = -1 Then
+                Exit Do
+            Else
+                liste = liste.Substring(StartIndex)
+
+                Dim EndIndex As Integer
+                EndIndex = liste.IndexOf(">")
+                If EndIndex = -1 Then
+                    Exit Do
+                Else
+                    kaynak_resim3 = liste.Substring(0, EndIndex + 1)
+                    liste = liste.Substring(EndIndex + 1)
+                    StartIndex = kaynak_resim3.IndexOf("=")
+                    ' The value runs from the first "=" to the first space, or to ">" when there
+                    ' is none; quotes are then stripped. The sample above yields
+                    ' 5.Bölüm/Images/resim548.jpg.
+                    kaynak_resim3 = kaynak_resim3.Substring(StartIndex + 1, kaynak_resim3.Length - StartIndex - 1)
+                    EndIndex = kaynak_resim3.IndexOf(" ")
+                    If EndIndex = -1 Then
+                        EndIndex = kaynak_resim3.IndexOf(">")
+                    End If
+                    kaynak_resim2 = kaynak_resim3.Substring(0, EndIndex)
+                    kaynak_resim1 = kaynak_resim2.Replace("""", "")
+                    kaynak_resim2 = kaynak_resim1.Replace("'", "")
+
+                    ' Eğer resim adresinde domain adı yoksa
+                    If kaynak_resim2.Contains("http://") = False Then
+                        ' Only the host is prepended; the page's path is not used.
+                        kaynak_resim2 = "http://" & uri.Host & kaynak_resim2
+                    End If
+
+                    ' Every candidate costs an extra request. Any failure, from a bad address to a
+                    ' network error, is swallowed so the scan goes on.
+                    Try
+                        If IsSupportedImage(New Uri(kaynak_resim2)) = True Then
+                            If htResim.Contains(kaynak_resim2) = False Then
+                                htResim.Add(kaynak_resim2, kaynak_resim2)
+                            End If
+                        End If
+                    Catch ex As Exception
+
+                    End Try
+
+
+                End If
+
+            End If
+        Loop
+
+        sr.Close()
+        s.Close()
+        response.Close()
+
+        Return htResim
+
+    End Function
+
+    Private Shared Function IsSupportedImage(ByVal uri As Uri)
+
+        Dim SupportedImage As Boolean = False
+
+        'Resim türü JPEG veya BMP ise
+        Dim request As HttpWebRequest = DirectCast(WebRequest.Create(uri), HttpWebRequest)
+        request.MaximumAutomaticRedirections = 4
+        request.MaximumResponseHeadersLength = 4
+        request.Credentials = CredentialCache.DefaultCredentials
+
+        ' GetResponse throws WebException for error status codes, and it reaches the caller.
+        Dim response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
+
+        ' Only the Content-Type header decides, so PNG and GIF are rejected.
+        If response.ContentType.Contains("image/jpeg") = True Or response.ContentType.Contains("image/x-ms-bmp") = True Then
+            SupportedImage = True
+        End If
+
+        response.Close()
+        Return SupportedImage
+
+    End Function
+
+    Shared Function GetWebPicture(ByVal uri As Uri) As Bitmap
+        ' The picture is requested twice: once for its type, once for its body.
+        If IsSupportedImage(uri) = False Then
+            Return Nothing
+        End If
+        Dim request As HttpWebRequest = DirectCast(WebRequest.Create(uri), HttpWebRequest)
+        request.MaximumAutomaticRedirections = 4
+        request.MaximumResponseHeadersLength = 4
+
+        request.Credentials = CredentialCache.DefaultCredentials
+
+        Dim response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
+
+        Dim receiveStream As Stream = response.GetResponseStream()
+
+        Dim readStream As New BinaryReader(receiveStream)
+
+        Dim s As New IO.MemoryStream
+        readStream.BaseStream.CopyTo(s)
+
+        receiveStream.Close()
+        readStream.Close()
+        response.Close()
+
+        ' The memory stream stays open because a Bitmap keeps reading from its source stream.
+        Return New Bitmap(s)
+
+
+    End Function
+
+End Class
