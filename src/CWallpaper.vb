@@ -97,7 +97,7 @@ Public Class CWallpaper
             Stil = Style.Centered
         End If
 
-        If logonwallpaper = True Then
+        If logonwallpaper = False Then
             SetWallpaper(strFileName, Stil)
         Else
             SetLogonWallpaper(strFileName, Stil)
@@ -110,7 +110,7 @@ Public Class CWallpaper
         ' Image.FromFile keeps the file locked while the image lives. A metafile cannot be cast to
         ' Bitmap.
         Dim img As Bitmap = DirectCast(System.Drawing.Image.FromFile(DosyaAdı), Bitmap)
-        If logonwallpaper Then
+        If Not logonwallpaper Then
             SetAsWallpaper(img, False)
         Else
             SetAsWallpaper(img, True)
@@ -138,16 +138,18 @@ Public Class CWallpaper
         img.UnlockBits(bmData)
         totalR = totalG = totalB = 0
 
-        MaxIdx = (img.Width - 1) * (img.Height - 1)
-        For CropIdx = 0 To MaxIdx Step 3
+        MaxIdx = bmData.Width * bmData.Height
+        For CropIdx = 0 To MaxIdx - 1
+            ' Each row starts at a multiple of the stride, which may hold padding past the pixels.
+            Dim i As Integer = (CropIdx \ bmData.Width) * bmData.Stride + (CropIdx Mod bmData.Width) * 3
             ' Each byte is scaled to 0..1, and the mean is scaled back to 0..255 at the end.
-            totalB += ImageByte(CropIdx) / 255
-            totalG += ImageByte(CropIdx + 1) / 255
-            totalR += ImageByte(CropIdx + 2) / 255
+            totalB += ImageByte(i) / 255
+            totalG += ImageByte(i + 1) / 255
+            totalR += ImageByte(i + 2) / 255
         Next CropIdx
-        totalR = totalR / (MaxIdx / 3)
-        totalG = totalG / (MaxIdx / 3)
-        totalB = totalB / (MaxIdx / 3)
+        totalR = totalR / MaxIdx
+        totalG = totalG / MaxIdx
+        totalB = totalB / MaxIdx
         Return Color.FromArgb(Convert.ToInt32(totalR * 255), Convert.ToInt32(totalG * 255), Convert.ToInt32(totalB * 255))
 
     End Function
