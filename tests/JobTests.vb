@@ -46,8 +46,12 @@ Public Class JobTests
                             ctx.Response.ContentType = "image/x-ms-bmp"
                             Solid(80, 60, Color.Blue).Save(body, ImageFormat.Bmp)
                     End Select
-                    ctx.Response.OutputStream.Write(body.ToArray(), 0, CInt(body.Length))
-                    ctx.Response.Close()
+                    'A client that reads only the headers may hang up before the body is written.
+                    Try
+                        ctx.Response.OutputStream.Write(body.ToArray(), 0, CInt(body.Length))
+                        ctx.Response.Close()
+                    Catch ex As Exception
+                    End Try
                 Loop
             End Sub)
         serve.IsBackground = True
@@ -117,26 +121,18 @@ Public Class JobTests
         Assert.Equal(New Size(800, 600), main.picPicture.Image.Size)
     End Sub
 
-    <Fact>
-    Public Sub SetWallpaper_SetsTheShownPictureOnTheDesktop()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub SetWallpaper_SetsTheShownPictureOnTheDesktopOrAtLogon(ByVal logon As Boolean)
         ClearWallpaper()
         Dim main As frmMain = OpenPage()
         main.lstPictures.SelectedItem = Site & "red.jpg"
+        main.chkLogon.Checked = logon
         main.btnSetWallpaper.PerformClick()
-        Assert.NotNull(Desktop().GetValue("WallpaperStyle"))
-        Assert.True(File.Exists(SystemFolder & "\calriLin.bmp"))
-        Assert.Null(LogonDesktop().GetValue("Wallpaper"))
-    End Sub
-
-    <Fact>
-    Public Sub SetWallpaper_SetsTheShownPictureAtLogon()
-        ClearWallpaper()
-        Dim main As frmMain = OpenPage()
-        main.lstPictures.SelectedItem = Site & "blue.bmp"
-        main.chkLogon.Checked = True
-        main.btnSetWallpaper.PerformClick()
-        Assert.Equal(SystemFolder & "\calriLinLogon.bmp", LogonDesktop().GetValue("Wallpaper"))
-        Assert.Null(Desktop().GetValue("WallpaperStyle"))
+        Assert.Equal(Not logon, Desktop().GetValue("WallpaperStyle") IsNot Nothing)
+        Assert.Equal(If(logon, SystemFolder & "\calriLinLogon.bmp", Nothing), LogonDesktop().GetValue("Wallpaper"))
+        Assert.True(File.Exists(SystemFolder & If(logon, "\calriLinLogon.bmp", "\calriLin.bmp")))
     End Sub
 
     <Fact>
