@@ -55,9 +55,9 @@ Public Class CWallpaper
             resizeOran = heightOran
             If widthOran > heightOran Then resizeOran = widthOran
 
-            ' The new bitmap keeps the source pixel format. Graphics.FromImage throws for indexed
-            ' formats.
-            Dim newimg As Bitmap = New Bitmap(CInt(img.Width / resizeOran), CInt(img.Height / resizeOran), img.PixelFormat)
+            ' The new bitmap keeps the source pixel format, save an indexed one, for which
+            ' Graphics.FromImage throws: that becomes 24-bit RGB.
+            Dim newimg As Bitmap = New Bitmap(CInt(img.Width / resizeOran), CInt(img.Height / resizeOran), If((img.PixelFormat And Imaging.PixelFormat.Indexed) = 0, img.PixelFormat, Imaging.PixelFormat.Format24bppRgb))
 
             Dim g As Graphics = Graphics.FromImage(newimg)
             g.DrawImage(img, 0, 0, newimg.Width + 1, newimg.Height + 1)
@@ -115,6 +115,7 @@ Public Class CWallpaper
         Else
             SetAsWallpaper(img, True)
         End If
+        img.Dispose()
     End Sub
 
     'Ortak bir Renk Çıkartan fonksiyon.
@@ -183,6 +184,7 @@ Public Class CWallpaper
         ' The style is written first so the refresh triggered here applies it. The flags save the
         ' setting to the profile and broadcast the change.
         SystemParametersInfo(SPI_SETDESKWALLPAPER, 0, path, SPIF_UPDATEINIFILE Or SPIF_SENDWININICHANGE)
+        regKey.Close()
 
     End Sub
 
@@ -213,6 +215,7 @@ Public Class CWallpaper
         ' Only the registry is updated here and nothing is broadcast, so the value is read at the
         ' next logon screen.
         regKey.SetValue("Wallpaper", path)
+        regKey.Close()
 
 
     End Sub

@@ -30,6 +30,7 @@ Public Class CWebPicture
 
         ' Non-HTML pages return Nothing rather than an empty table.
         If response.ContentType.Contains("text/html") = False Then
+            response.Close()
             Return Nothing
         End If
 
@@ -67,9 +68,10 @@ Public Class CWebPicture
                     kaynak_resim2 = kaynak_resim1.Replace("'", "")
 
                     ' Eğer resim adresinde domain adı yoksa
-                    If kaynak_resim2.Contains("http://") = False Then
-                        ' Only the host is prepended; the page's path is not used.
-                        kaynak_resim2 = "http://" & uri.Host & kaynak_resim2
+                    Dim adres As Uri = Nothing
+                    If Uri.TryCreate(uri, kaynak_resim2, adres) = True Then
+                        ' A relative address is resolved against the page's address; an absolute one stays.
+                        kaynak_resim2 = adres.ToString()
                     End If
 
                     ' Every candidate costs an extra request. Any failure, from a bad address to a
@@ -106,7 +108,8 @@ Public Class CWebPicture
         Dim request As HttpWebRequest = DirectCast(WebRequest.Create(uri), HttpWebRequest)
         request.MaximumAutomaticRedirections = 4
         request.MaximumResponseHeadersLength = 4
-        request.Credentials = CredentialCache.DefaultCredentials
+        ' The picture's host is named by the page, so the user's credentials are not offered to it.
+        request.UseDefaultCredentials = False
 
         ' GetResponse throws WebException for error status codes, and it reaches the caller.
         Dim response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
@@ -130,7 +133,7 @@ Public Class CWebPicture
         request.MaximumAutomaticRedirections = 4
         request.MaximumResponseHeadersLength = 4
 
-        request.Credentials = CredentialCache.DefaultCredentials
+        request.UseDefaultCredentials = False
 
         Dim response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
 
@@ -140,6 +143,7 @@ Public Class CWebPicture
 
         Dim s As New IO.MemoryStream
         readStream.BaseStream.CopyTo(s)
+        s.Position = 0
 
         receiveStream.Close()
         readStream.Close()

@@ -17,7 +17,7 @@ Public Class JobTests
     Private Shared ReadOnly Site As String = StartSite()
     Private Shared ReadOnly SystemFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.System)
 
-    'A page on 127.0.0.1 that names a JPEG twice, a PNG and a BMP, and those pictures, drawn when asked for.
+    'A page on 127.0.0.1 that names a JPEG twice, a PNG and, by a relative address, a BMP, and those pictures, drawn when asked for.
     Private Shared Function StartSite() As String
         Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
         probe.Start()
@@ -34,7 +34,7 @@ Public Class JobTests
                     Select Case ctx.Request.Url.AbsolutePath
                         Case "/page.html"
                             ctx.Response.ContentType = "text/html; charset=utf-8"
-                            Dim page As String = String.Format("<img src=""{0}red.jpg"" width=""9""><img src='{0}red.jpg'><img src=""{0}red.png""><img src=""{0}blue.bmp"">", address)
+                            Dim page As String = String.Format("<img src=""{0}red.jpg"" width=""9""><img src='{0}red.jpg'><img src=""{0}red.png""><img src=""blue.bmp"">", address)
                             body.Write(System.Text.Encoding.UTF8.GetBytes(page), 0, page.Length)
                         Case "/red.jpg"
                             ctx.Response.ContentType = "image/jpeg"
@@ -158,10 +158,12 @@ Public Class JobTests
         Assert.True(about.IsDisposed)
     End Sub
 
-    <Fact>
-    Public Sub SetWallpaper_ScalesAPictureLargerThanTheScreenToFit()
+    <Theory>
+    <InlineData(PixelFormat.Format24bppRgb)>
+    <InlineData(PixelFormat.Format8bppIndexed)>
+    Public Sub SetWallpaper_ScalesAPictureLargerThanTheScreenToFit(ByVal format As PixelFormat)
         Dim bounds As Rectangle = Screen.PrimaryScreen.Bounds
-        Call New CWallpaper().SetAsWallpaper(Solid(bounds.Width * 2, bounds.Height \ 2, Color.Gray))
+        Call New CWallpaper().SetAsWallpaper(New Bitmap(bounds.Width * 2, bounds.Height \ 2, format))
         Using saved As New Bitmap(SystemFolder & "\calriLin.bmp")
             Assert.Equal(New Size(bounds.Width, bounds.Height \ 4), saved.Size)
         End Using
