@@ -55,8 +55,8 @@ Public Class CWallpaper
             resizeOran = heightOran
             If widthOran > heightOran Then resizeOran = widthOran
 
-            ' The new bitmap keeps the source pixel format, save an indexed one, for which
-            ' Graphics.FromImage throws: that becomes 24-bit RGB.
+            ' The new bitmap keeps the source pixel format, except that an indexed one, for which
+            ' Graphics.FromImage throws, becomes 24-bit RGB.
             Dim newimg As Bitmap = New Bitmap(CInt(img.Width / resizeOran), CInt(img.Height / resizeOran), If((img.PixelFormat And Imaging.PixelFormat.Indexed) = 0, img.PixelFormat, Imaging.PixelFormat.Format24bppRgb))
 
             Dim g As Graphics = Graphics.FromImage(newimg)
