@@ -47,13 +47,13 @@ Public Class CWallpaper
         ' Images are scaled only when they exceed the primary screen, so smaller images keep their
         ' size.
         If img.Width > SSBoyutları.Width Or img.Height > SSBoyutları.Height Then
-            widthOran = img.Height / SSBoyutları.Height
-            heightOran = img.Width / SSBoyutları.Width
+            heightOran = img.Height / SSBoyutları.Height
+            widthOran = img.Width / SSBoyutları.Width
 
             ' The larger ratio is used so both sides fit. For example, 4000x1000 on a 1920x1080
             ' screen gives ratios 0.93 and 2.08, so 2.08 is used and the result is 1920x480.
-            resizeOran = heightOran
-            If widthOran > heightOran Then resizeOran = widthOran
+            resizeOran = widthOran
+            If heightOran > widthOran Then resizeOran = heightOran
 
             ' The new bitmap keeps the source pixel format, except that an indexed one, for which
             ' Graphics.FromImage throws, becomes 24-bit RGB.
@@ -66,7 +66,7 @@ Public Class CWallpaper
         End If
 
         'System.Drawing.Rectangle yerine ComonColor'u kullan.
-        Dim fX As Decimal
+        Dim aspectOran As Decimal
         Dim CommonColor As Color
         CommonColor = GetCommonColor(img)
         ' Element 1 is COLOR_BACKGROUND. RGB packs 0x00BBGGRR, the COLORREF layout SetSysColors
@@ -84,14 +84,14 @@ Public Class CWallpaper
         ' Each call overwrites the same fixed file name. Writing into the System folder needs
         ' administrator rights.
         img.Save(strFileName, System.Drawing.Imaging.ImageFormat.Bmp)
-        fX = img.Height / img.Width
+        aspectOran = img.Height / img.Width
 
         Dim Stil As Style
         ' Both sides must be under 640x480 to tile. A 1920x1080 image gives 0.5625 and is
         ' stretched; a square image gives 1.0 and is centred.
         If img.Width < 640 And img.Height < 480 Then
             Stil = Style.Tiled
-        ElseIf Convert.ToDouble(fX) > 0.55 And Convert.ToDouble(fX) < 1.0 Then
+        ElseIf Convert.ToDouble(aspectOran) > 0.55 And Convert.ToDouble(aspectOran) < 1.0 Then
             Stil = Style.Stretched
         Else
             Stil = Style.Centered
@@ -128,7 +128,7 @@ Public Class CWallpaper
         Dim totalR, totalG, totalB As Decimal
         Dim ImageByte() As Byte
         Dim bmData As System.Drawing.Imaging.BitmapData
-        Dim CropIdx, MaxIdx As Integer
+        Dim PixelIdx, PixelCount As Integer
         Dim rect As System.Drawing.Rectangle = New Rectangle(0, 0, _
         img.Width, img.Height)
         bmData = img.LockBits(rect, Imaging.ImageLockMode.ReadOnly, img.PixelFormat)
@@ -139,18 +139,18 @@ Public Class CWallpaper
         img.UnlockBits(bmData)
         totalR = totalG = totalB = 0
 
-        MaxIdx = bmData.Width * bmData.Height
-        For CropIdx = 0 To MaxIdx - 1
+        PixelCount = bmData.Width * bmData.Height
+        For PixelIdx = 0 To PixelCount - 1
             ' Each row starts at a multiple of the stride, which may hold padding past the pixels.
-            Dim i As Integer = (CropIdx \ bmData.Width) * bmData.Stride + (CropIdx Mod bmData.Width) * 3
+            Dim i As Integer = (PixelIdx \ bmData.Width) * bmData.Stride + (PixelIdx Mod bmData.Width) * 3
             ' Each byte is scaled to 0..1, and the mean is scaled back to 0..255 at the end.
             totalB += ImageByte(i) / 255
             totalG += ImageByte(i + 1) / 255
             totalR += ImageByte(i + 2) / 255
-        Next CropIdx
-        totalR = totalR / MaxIdx
-        totalG = totalG / MaxIdx
-        totalB = totalB / MaxIdx
+        Next PixelIdx
+        totalR = totalR / PixelCount
+        totalG = totalG / PixelCount
+        totalB = totalB / PixelCount
         Return Color.FromArgb(Convert.ToInt32(totalR * 255), Convert.ToInt32(totalG * 255), Convert.ToInt32(totalB * 255))
 
     End Function
