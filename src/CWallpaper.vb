@@ -1,4 +1,3 @@
-Imports System.IO
 ''' <summary>
 ''' Sets the desktop or logon wallpaper. It saves a BMP into the System folder and writes the layout
 ''' to the registry.
@@ -39,7 +38,7 @@ Public Class CWallpaper
     Sub SetAsWallpaper(ByVal img As Bitmap, Optional ByVal logonwallpaper As Boolean = False)
         Dim strFileName As String
         Dim SSBoyutları As Rectangle
-        Dim resizeOran As Object = 1
+        Dim resizeOran As Decimal = 1
         SSBoyutları = Screen.PrimaryScreen.Bounds
 
         'Görüntü boyutlarını Ekran boyutlarına göre düzelt
@@ -91,7 +90,7 @@ Public Class CWallpaper
         ' stretched; a square image gives 1.0 and is centred.
         If img.Width < 640 And img.Height < 480 Then
             Stil = Style.Tiled
-        ElseIf Convert.ToDouble(aspectOran) > 0.55 And Convert.ToDouble(aspectOran) < 1.0 Then
+        ElseIf aspectOran > 0.55 And aspectOran < 1.0 Then
             Stil = Style.Stretched
         Else
             Stil = Style.Centered
@@ -106,7 +105,6 @@ Public Class CWallpaper
 
     End Sub
     Sub SetAsWallpaper(ByVal DosyaAdı As String, Optional ByVal logonwallpaper As Boolean = False)
-        Dim inf As FileInfo = New System.IO.FileInfo(DosyaAdı)
         ' Image.FromFile keeps the file locked while the image lives. A metafile cannot be cast to
         ' Bitmap.
         Dim img As Bitmap = DirectCast(System.Drawing.Image.FromFile(DosyaAdı), Bitmap)
@@ -137,7 +135,6 @@ Public Class CWallpaper
         ' In 24-bit data each pixel is stored blue, green, red.
         System.Runtime.InteropServices.Marshal.Copy(bmData.Scan0, ImageByte, 0, bmData.Stride * bmData.Height)
         img.UnlockBits(bmData)
-        totalR = totalG = totalB = 0
 
         PixelCount = bmData.Width * bmData.Height
         For PixelIdx = 0 To PixelCount - 1
@@ -168,17 +165,14 @@ Public Class CWallpaper
                 ' Both values are written as strings, the type the desktop reads them as.
                 regKey.SetValue("WallpaperStyle", "2")
                 regKey.SetValue("TileWallpaper", "0")
-                Exit Select
 
             Case Style.Centered
                 regKey.SetValue("WallpaperStyle", "1")
                 regKey.SetValue("TileWallpaper", "0")
-                Exit Select
 
             Case Style.Tiled
                 regKey.SetValue("WallpaperStyle", "1")
                 regKey.SetValue("TileWallpaper", "1")
-                Exit Select
         End Select
 
         ' The style is written first so the refresh triggered here applies it. The flags save the
@@ -201,16 +195,13 @@ Public Class CWallpaper
             Case Style.Stretched
                 regKey.SetValue("WallpaperStyle", "2")
                 regKey.SetValue("TileWallpaper", "0")
-                Exit Select
             Case Style.Centered
                 regKey.SetValue("WallpaperStyle", "1")
                 regKey.SetValue("TileWallpaper", "0")
-                Exit Select
 
             Case Style.Tiled
                 regKey.SetValue("WallpaperStyle", "1")
                 regKey.SetValue("TileWallpaper", "1")
-                Exit Select
         End Select
         ' Only the registry is updated here and nothing is broadcast, so the value is read at the
         ' next logon screen.
