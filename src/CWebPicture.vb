@@ -10,13 +10,13 @@ Public Class CWebPicture
     Public Shared Function ParsePictures(ByVal uri As Uri) As Hashtable
 
         '<img src="5.Bölüm/Images/resim548.jpg" width="250" height="175"> örnek
-        Dim liste As String
+        Dim sayfa As String
         Dim sr As StreamReader
         Dim s As Stream
         Dim StartIndex As Integer
         ' Used as a set: key and value are both the address, so duplicates are skipped.
         Dim htResim As Hashtable = New Hashtable
-        Dim kaynak_resim1, kaynak_resim2, kaynak_resim3 As String
+        Dim kaynak_resim1, kaynak_resim, etiket As String
         Dim request As HttpWebRequest = DirectCast(WebRequest.Create(uri), HttpWebRequest)
         request.MaximumAutomaticRedirections = 4
         ' The header limit is in kilobytes; longer headers make GetResponse throw.
@@ -37,49 +37,49 @@ Public Class CWebPicture
         s = response.GetResponseStream
         sr = New StreamReader(s, System.Text.Encoding.GetEncoding(response.CharacterSet))
 
-        liste = sr.ReadToEnd
+        sayfa = sr.ReadToEnd
 
-        Do Until liste = String.Empty
+        Do Until sayfa = String.Empty
             ' Matching is case-sensitive and needs src as the first attribute after "<img".
-            StartIndex = liste.IndexOf("<img src")
+            StartIndex = sayfa.IndexOf("<img src")
             If StartIndex = -1 Then
                 Exit Do
             Else
-                liste = liste.Substring(StartIndex)
+                sayfa = sayfa.Substring(StartIndex)
 
                 Dim EndIndex As Integer
-                EndIndex = liste.IndexOf(">")
+                EndIndex = sayfa.IndexOf(">")
                 If EndIndex = -1 Then
                     Exit Do
                 Else
-                    kaynak_resim3 = liste.Substring(0, EndIndex + 1)
-                    liste = liste.Substring(EndIndex + 1)
-                    StartIndex = kaynak_resim3.IndexOf("=")
+                    etiket = sayfa.Substring(0, EndIndex + 1)
+                    sayfa = sayfa.Substring(EndIndex + 1)
+                    StartIndex = etiket.IndexOf("=")
                     ' The value runs from the first "=" to the first space, or to ">" when there
                     ' is none; quotes are then stripped. The sample above yields
                     ' 5.Bölüm/Images/resim548.jpg.
-                    kaynak_resim3 = kaynak_resim3.Substring(StartIndex + 1, kaynak_resim3.Length - StartIndex - 1)
-                    EndIndex = kaynak_resim3.IndexOf(" ")
+                    etiket = etiket.Substring(StartIndex + 1, etiket.Length - StartIndex - 1)
+                    EndIndex = etiket.IndexOf(" ")
                     If EndIndex = -1 Then
-                        EndIndex = kaynak_resim3.IndexOf(">")
+                        EndIndex = etiket.IndexOf(">")
                     End If
-                    kaynak_resim2 = kaynak_resim3.Substring(0, EndIndex)
-                    kaynak_resim1 = kaynak_resim2.Replace("""", "")
-                    kaynak_resim2 = kaynak_resim1.Replace("'", "")
+                    kaynak_resim = etiket.Substring(0, EndIndex)
+                    kaynak_resim1 = kaynak_resim.Replace("""", "")
+                    kaynak_resim = kaynak_resim1.Replace("'", "")
 
                     ' Eğer resim adresinde domain adı yoksa
                     Dim adres As Uri = Nothing
-                    If Uri.TryCreate(uri, kaynak_resim2, adres) = True Then
+                    If Uri.TryCreate(uri, kaynak_resim, adres) = True Then
                         ' A relative address is resolved against the page's address; an absolute one stays.
-                        kaynak_resim2 = adres.ToString()
+                        kaynak_resim = adres.ToString()
                     End If
 
                     ' Every candidate costs an extra request. Any failure, from a bad address to a
                     ' network error, is swallowed so the scan goes on.
                     Try
-                        If IsSupportedImage(New Uri(kaynak_resim2)) = True Then
-                            If htResim.Contains(kaynak_resim2) = False Then
-                                htResim.Add(kaynak_resim2, kaynak_resim2)
+                        If IsSupportedImage(New Uri(kaynak_resim)) = True Then
+                            If htResim.Contains(kaynak_resim) = False Then
+                                htResim.Add(kaynak_resim, kaynak_resim)
                             End If
                         End If
                     Catch ex As Exception
