@@ -16,7 +16,7 @@ Public Class CWebPicture
         Dim StartIndex As Integer
         ' Used as a set: key and value are both the address, so duplicates are skipped.
         Dim htResim As Hashtable = New Hashtable
-        Dim kaynak_resim1, kaynak_resim, etiket As String
+        Dim kaynak_resim, etiket As String
         Dim request As HttpWebRequest = DirectCast(WebRequest.Create(uri), HttpWebRequest)
         request.MaximumAutomaticRedirections = 4
         ' The header limit is in kilobytes; longer headers make GetResponse throw.
@@ -64,8 +64,7 @@ Public Class CWebPicture
                         EndIndex = etiket.IndexOf(">")
                     End If
                     kaynak_resim = etiket.Substring(0, EndIndex)
-                    kaynak_resim1 = kaynak_resim.Replace("""", "")
-                    kaynak_resim = kaynak_resim1.Replace("'", "")
+                    kaynak_resim = kaynak_resim.Replace("""", "").Replace("'", "")
 
                     ' Eğer resim adresinde domain adı yoksa
                     Dim adres As Uri = Nothing
@@ -100,7 +99,7 @@ Public Class CWebPicture
 
     End Function
 
-    Private Shared Function IsSupportedImage(ByVal uri As Uri)
+    Private Shared Function IsSupportedImage(ByVal uri As Uri) As Boolean
 
         Dim SupportedImage As Boolean = False
 
@@ -139,14 +138,11 @@ Public Class CWebPicture
 
         Dim receiveStream As Stream = response.GetResponseStream()
 
-        Dim readStream As New BinaryReader(receiveStream)
-
         Dim s As New IO.MemoryStream
-        readStream.BaseStream.CopyTo(s)
+        receiveStream.CopyTo(s)
         s.Position = 0
 
         receiveStream.Close()
-        readStream.Close()
         response.Close()
 
         ' The memory stream stays open because a Bitmap keeps reading from its source stream.
